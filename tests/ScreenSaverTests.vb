@@ -50,12 +50,19 @@ Public Class ScreenSaverTests
             End Sub)
     End Sub
 
-    <Fact>
-    Sub KeyPressEnds()
+    ''' <summary>Starts the built meiro.exe /s and finds its window.</summary>
+    Private Shared Function StartSaver(ByRef window As String) As Process
         Dim dir As String = NewFolder()
         ParkPointer()
-        Using p As Process = StartMeiro(dir, "/s")
-            Dim w As String = MazeWindow()
+        Dim p As Process = StartMeiro(dir, "/s")
+        window = MazeWindow()
+        Return p
+    End Function
+
+    <Fact>
+    Sub KeyPressEnds()
+        Dim w As String = Nothing
+        Using p As Process = StartSaver(w)
             Xdo("windowfocus " & w)
             Xdo("key a")
             Assert.True(p.WaitForExit(10000), "a key did not end the screen saver")
@@ -64,10 +71,8 @@ Public Class ScreenSaverTests
 
     <Fact>
     Sub OnlyMouseMoveOverThreePixelsAfterFirstEnds()
-        Dim dir As String = NewFolder()
-        ParkPointer()
-        Using p As Process = StartMeiro(dir, "/s")
-            Dim w As String = MazeWindow()
+        Dim w As String = Nothing
+        Using p As Process = StartSaver(w)
             ' Left of x 90 no picture passes under the pointer.
             Xdo("mousemove --window " & w & " 20 200")
             Xdo("mousemove --window " & w & " 23 197")

@@ -1,6 +1,13 @@
 ''' <summary>The settings dialog (/c), as Launcher opens it.</summary>
 Public Class SettingsDialogTests
 
+    ''' <summary>The characters' boxes ticked, the reflection boxes' texts, and which of those are enabled.</summary>
+    Private Shared Sub AssertBoxes(f As Form, checked As String, texts As String, enabled As String)
+        Assert.Equal(checked, Values(f, "Checked", "C1", "C2", "C3"))
+        Assert.Equal(texts, Values(f, "Text", "re1", "re2", "re3"))
+        Assert.Equal(enabled, Values(f, "Enabled", "re1", "re2", "re3"))
+    End Sub
+
     <Fact>
     Sub NoArgumentShowsNothing()
         NewFolder()
@@ -21,9 +28,7 @@ Public Class SettingsDialogTests
                 Assert.True(Ctl(f, "g2").Checked)
                 Assert.False(Ctl(f, "g1").Checked)
                 ' Only a stored 1 ticks a box.
-                Assert.Equal("False,True,True", Values(f, "Checked", "C1", "C2", "C3"))
-                Assert.Equal("0.5,0.25,0.75", Values(f, "Text", "re1", "re2", "re3"))
-                Assert.Equal("False,True,True", Values(f, "Enabled", "re1", "re2", "re3"))
+                AssertBoxes(f, "False,True,True", "0.5,0.25,0.75", "False,True,True")
             End Sub)
     End Sub
 
@@ -33,9 +38,7 @@ Public Class SettingsDialogTests
         RunMain({"/c"},
             Sub(f)
                 Assert.True(Ctl(f, "g1").Checked)
-                Assert.Equal("True,False,False", Values(f, "Checked", "C1", "C2", "C3"))
-                Assert.Equal("0.95,0.90,0.93", Values(f, "Text", "re1", "re2", "re3"))
-                Assert.Equal("True,False,False", Values(f, "Enabled", "re1", "re2", "re3"))
+                AssertBoxes(f, "True,False,False", "0.95,0.90,0.93", "True,False,False")
             End Sub)
     End Sub
 
@@ -48,9 +51,7 @@ Public Class SettingsDialogTests
                 Ctl(f, "Button2").PerformClick()
                 Assert.True(Ctl(f, "g1").Checked)
                 Assert.False(Ctl(f, "g2").Checked)
-                Assert.Equal("True,False,False", Values(f, "Checked", "C1", "C2", "C3"))
-                Assert.Equal("0.95,0.9,0.93", Values(f, "Text", "re1", "re2", "re3"))
-                Assert.Equal("True,False,False", Values(f, "Enabled", "re1", "re2", "re3"))
+                AssertBoxes(f, "True,False,False", "0.95,0.9,0.93", "True,False,False")
             End Sub)
     End Sub
 
