@@ -189,16 +189,18 @@ Public Class MazeForm
                     ElseIf O(i).Bottom < O(j).TopPad And O(i).Right > O(j).RightPad Then
                         tstate = 6
                     ElseIf O(i).Bottom < O(j).TopPad Or O(j).BottomPad < O(i).Top Then
+                        Dim tv As Integer = vy(i)
                         vy(i) = vy(j)
-                        vy(j) = vy(i)
+                        vy(j) = tv
                         vx(i) += -1
                         vx(j) += 1
                     Else
                         ' Pushes the pair 20 px apart sideways.
                         dx(i) = dx(i) - 20
                         dx(j) = dx(j) + 20
+                        Dim tv As Integer = vx(i)
                         vx(i) = vx(j)
-                        vx(j) = vx(i)
+                        vx(j) = tv
                     End If
 
                 End If
@@ -275,17 +277,18 @@ Public Class MazeForm
         If File.Exists(tFile) Then
             Dim mySetting As Setting
             Dim serializer As XmlSerializer = New XmlSerializer(GetType(Setting))
-            Dim fs As FileStream = New FileStream(tFile, FileMode.Open)
-            mySetting = CType(serializer.Deserialize(fs), Setting)
-            fs.Close()
+            Using fs As FileStream = New FileStream(tFile, FileMode.Open)
+                mySetting = CType(serializer.Deserialize(fs), Setting)
+            End Using
 
             If mySetting.G_Type = "earth" Then
-                ' ay was already filled with 10 at construction, so a new g takes effect only
-                ' where ay is reset to g; any other G_Type keeps 10.
+                ' ay was filled with 10 at construction, so it is filled again once g is read;
+                ' any other G_Type keeps 10.
                 g = 10
             ElseIf mySetting.G_Type = "moon" Then
                 g = 2
             End If
+            ay = New Integer() {g, g, g}
 
             ' Loops run 0 to N, so member_counter must be 1 to 3 and match the number of
             ' Charas_OK entries equal to 1.

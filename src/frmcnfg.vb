@@ -104,12 +104,11 @@ Public Class frmcnfg
             Dim ShallowCopy As Setting
             'シリアライズ対象オブジェクトとField名を指定してインスタンス作成
             Dim deserializer As New XmlSerializer(GetType(Setting))
-            Dim fs As FileStream
-            fs = New FileStream(SaveFileName, FileMode.Open)
+            Using fs As New FileStream(SaveFileName, FileMode.Open)
 
-            'シリアライズ
-            ShallowCopy = CType(deserializer.Deserialize(fs), Setting)
-            fs.Close()
+                'シリアライズ
+                ShallowCopy = CType(deserializer.Deserialize(fs), Setting)
+            End Using
             '各プロパティに格納。
             If ShallowCopy.G_Type = "moon" Then
                 g2.Checked = True

@@ -42,7 +42,7 @@ Public Class ScreenSaverTests
             Sub(f)
                 Assert.Equal(1, Field(f, "N"))
                 Assert.Equal(2, Field(f, "g"))
-                Assert.Equal(10, Field(f, "ay")(0))
+                Assert.Equal(2, Field(f, "ay")(0))
                 Assert.Equal(0.2F, Field(f, "re")(0))
                 Assert.Equal(0.3F, Field(f, "re")(1))
                 Assert.Equal(ResourcePixel("meiro.reisia_ite.jpg"), Field(f, "S_pic")(0, 0).GetPixel(75, 75))
@@ -195,14 +195,14 @@ Public Class TickRuleTests
 
     <Fact>
     Sub OverlappingPicturesCancelLiftAndExchangeSpeeds()
-        ' Side by side within 50 px: pushed 20 px apart, both take the second's vx.
+        ' Side by side within 50 px: pushed 20 px apart, and vx swapped.
         Using f As meiro.MazeForm = NewMaze(1)
             Field(f, "Elevator_Switch")(0) = 1
             Place(f, 0, 300, 210, 3, 0)
             Place(f, 1, 322, 210, -2, 0)
             Tick(f)
             Assert.Equal("280,200,-2,-10", State(f, 0))
-            Assert.Equal("340,210,-2,10", State(f, 1))
+            Assert.Equal("340,210,0,10", State(f, 1))
             Assert.Equal(0, Field(f, "Elevator_Switch")(0))
             Assert.Equal(10, Field(f, "ay")(0))
         End Using
@@ -213,6 +213,14 @@ Public Class TickRuleTests
             Tick(f)
             Assert.Equal("300,200,-3,10", State(f, 0))
             Assert.Equal("420,220,4,10", State(f, 1))
+        End Using
+        ' The second one 100 to 150 px lower and 50 to 100 px to the right: vy swapped, -1 and +1.
+        Using f As meiro.MazeForm = NewMaze(1)
+            Place(f, 0, 300, 200, 2, 4)
+            Place(f, 1, 370, 320, -1, -6)
+            Tick(f)
+            Assert.Equal("302,204,1,4", State(f, 0))
+            Assert.Equal("369,314,0,14", State(f, 1))
         End Using
     End Sub
 End Class
