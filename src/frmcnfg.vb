@@ -101,16 +101,16 @@ Public Class frmcnfg
         If File.Exists(SaveFileName) Then
 
             'XMLの読み込み処理
-            Dim ShallowCopy As Setting
+            Dim mySetting As Setting
             'シリアライズ対象オブジェクトとField名を指定してインスタンス作成
             Dim deserializer As New XmlSerializer(GetType(Setting))
             Using fs As New FileStream(SaveFileName, FileMode.Open)
 
                 'シリアライズ
-                ShallowCopy = CType(deserializer.Deserialize(fs), Setting)
+                mySetting = CType(deserializer.Deserialize(fs), Setting)
             End Using
             '各プロパティに格納。
-            If ShallowCopy.G_Type = "moon" Then
+            If mySetting.G_Type = "moon" Then
                 g2.Checked = True
                 g1.Checked = False
             Else
@@ -118,24 +118,24 @@ Public Class frmcnfg
                 g2.Checked = False
             End If
             ' Only a stored 1 ticks the box; any other value leaves it clear.
-            If ShallowCopy.Charas_OK(0) = 1 Then
+            If mySetting.Charas_OK(0) = 1 Then
                 C1.Checked = True
             Else
                 C1.Checked = False
             End If
-            If ShallowCopy.Charas_OK(1) = 1 Then
+            If mySetting.Charas_OK(1) = 1 Then
                 C2.Checked = True
             Else
                 C2.Checked = False
             End If
-            If ShallowCopy.Charas_OK(2) = 1 Then
+            If mySetting.Charas_OK(2) = 1 Then
                 C3.Checked = True
             Else
                 C3.Checked = False
             End If
-            re1.Text = ShallowCopy.reflect(0)
-            re2.Text = ShallowCopy.reflect(1)
-            re3.Text = ShallowCopy.reflect(2)
+            re1.Text = mySetting.reflect(0)
+            re2.Text = mySetting.reflect(1)
+            re3.Text = mySetting.reflect(2)
 
         End If
     End Sub
