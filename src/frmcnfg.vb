@@ -1,6 +1,5 @@
 Imports System.Xml.Serialization '追加
 Imports System.IO
-Imports System.Reflection
 Public Class frmcnfg
     Dim SaveFileName As String = "c:\DSLoH_heroines\test.xml"
 
@@ -95,8 +94,6 @@ Public Class frmcnfg
     End Sub
 
     Private Sub frmcnfg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim myAsm As Assembly
-        myAsm = Assembly.GetExecutingAssembly()
         ' With no saved file, the designer defaults stay in place.
         If File.Exists(SaveFileName) Then
 
