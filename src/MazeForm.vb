@@ -260,8 +260,8 @@ Public Class MazeForm
         Dim i As Integer
         Dim month, day As Integer
 
-        day = Integer.Parse(tdate.Day)
-        month = Integer.Parse(tdate.Month)
+        day = tdate.Day
+        month = tdate.Month
 
         ' The day and month set the starting speeds, e.g. on day 13 the second picture moves
         ' left 13 px per tick.
