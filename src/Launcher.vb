@@ -1,7 +1,6 @@
 Public Class Launcher
     <STAThread()> _
     Shared Sub Main(ByVal args() As String)
-        Dim prev As Boolean = False
         If args.Length > 0 Then
             ' Only the first two characters are compared, so an argument such as "/c:1234"
             ' still counts as "/c".
@@ -13,8 +12,7 @@ Public Class Launcher
                 Dim frmcnfg As New meiro.frmcnfg()
                 frmcnfg.ShowDialog()
             ElseIf argbt = "/s" Then
-                prev = PrevInstance()
-                If prev = False Then
+                If PrevInstance() = False Then
                     Dim scr As New MazeForm()
                     scr.ShowDialog()
                 End If
